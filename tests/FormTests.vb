@@ -1,0 +1,148 @@
+' The jobs of Form1, driven as a user drives them, against the stand-in sign on ./COM1. One class,
+' since the tests share ./COM1 and the screen.
+Public Class FormTests
+    Implements IDisposable
+
+    Private sign As Process
+    Private form As Stroca.Form1
+    Private dialog As Form
+    Private timer As Timer
+
+    ' Starts the stand-in sign on ./COM1 and opens the form on it.
+    Private Function Open() As Stroca.Form1
+        Dispose()
+        sign = Process.Start(New ProcessStartInfo("../../../../stubs/sign.sh") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Do Until File.Exists("COM1") : Threading.Thread.Sleep(50) : Loop
+        form = New Stroca.Form1
+        form.Show()
+        Return form
+    End Function
+
+    ' All that the sign has got: it is stopped to read it.
+    Private Function Received() As String
+        Threading.Thread.Sleep(300)
+        sign.Kill()
+        Return sign.StandardOutput.ReadToEnd()
+    End Function
+
+    ' Whether this process holds the pseudo-terminal that ./COM1 points at.
+    Private Shared Function HoldsPort() As Boolean
+        Dim find = Process.Start(New ProcessStartInfo("bash", "-c ""find /proc/" & Process.GetCurrentProcess().Id & "/fd -lname $(readlink COM1)""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return find.StandardOutput.ReadToEnd() <> ""
+    End Function
+
+    ' Answers the next modal dialog: the path goes in its file name box, then its button is clicked.
+    Private Sub Answer(path As String, button As String)
+        timer = New Timer With {.Interval = 300}
+        AddHandler timer.Tick,
+            Sub()
+                Dim d = Application.OpenForms(Application.OpenForms.Count - 1)
+                If TypeOf d Is Stroca.Form1 Then Return
+                timer.Stop()
+                dialog = d
+                Dim all = AllControls(d).ToList()
+                For Each name In all.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                    name.Text = path
+                Next
+                all.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+            End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Iterator Function AllControls(parent As Control) As IEnumerable(Of Control)
+        For Each c As Control In parent.Controls
+            Yield c
+            For Each child In AllControls(c)
+                Yield child
+            Next
+        Next
+    End Function
+
+    ' The frame the sign should get: "S", then the length in two values, the speed, the text's
+    ' Windows-1251 codes and zeros, 512 values in all, each as two hex digits.
+    Private Shared Function Frame(low As Integer, high As Integer, speed As Integer, text As String) As String
+        Dim values = {CByte(low), CByte(high), CByte(speed)}.Concat(Encoding.GetEncoding(1251).GetBytes(text))
+        Return "S" & String.Concat(values.Select(Function(v) v.ToString("X2"))).PadRight(1024, "0"c)
+    End Function
+
+    ' Sends the text with Run string from a new form and gives what the sign got.
+    Private Function Send(text As String, upper As Boolean, speedIndex As Integer) As String
+        Dim f = Open()
+        f.Controls("tbText").Text = text
+        CType(f.Controls("cbUpper"), CheckBox).Checked = upper
+        CType(f.Controls("cmbSpeed"), ComboBox).SelectedIndex = speedIndex
+        CType(f.Controls("btnLoadRunString"), Button).PerformClick()
+        Return Received()
+    End Function
+
+    <Fact>
+    Public Sub StartOpensTheWindowAndCOM1OrTellsWhy()
+        Dim f = Open()
+        Assert.True(f.Visible)
+        Assert.True(HoldsPort())
+
+        Dispose()
+        Answer("", "OK")
+        form = New Stroca.Form1
+        form.Show()
+        Assert.Equal("MessageBoxForm", dialog.GetType().Name)
+        Assert.True(form.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub OpenReadsAWindows1251File()
+        Dim path = IO.Path.GetFullPath("open.txt")
+        Dim text = "Бегущая строка" & vbCrLf & "Вторая Line"
+        File.WriteAllBytes(path, Encoding.GetEncoding(1251).GetBytes(text))
+        Dim f = Open()
+        Answer(path, "Open")
+        CType(f.Controls("Button1"), Button).PerformClick()
+        Assert.Equal(text, f.Controls("tbText").Text)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheBoxAsWindows1251()
+        Dim path = IO.Path.GetFullPath("save.txt")
+        File.Delete(path)
+        Dim text = "Бегущая строка" & vbCrLf & "Вторая Line"
+        Dim f = Open()
+        f.Controls("tbText").Text = text
+        Answer(path, "Save")
+        CType(f.Controls("Button2"), Button).PerformClick()
+        Assert.Equal(Encoding.GetEncoding(1251).GetBytes(text & Environment.NewLine), File.ReadAllBytes(path))
+    End Sub
+
+    <Fact>
+    Public Sub RunStringSendsTheFrame()
+        Dim demo = "      ЭТО ДЕМО РЕЖИМ. ЗАГРУЗИТЕ СВОЙ ТЕКСТ!      "
+        Dim titles As New List(Of String)
+        Dim sent = Send("", True, 0)
+        Assert.Equal(Frame(demo.Length, 0, 1, demo), sent)
+        Assert.Equal(demo, form.Controls("tbText").Text)
+
+        Dim mixed = "Бегущая строка, Line"
+        Assert.Equal(Frame(mixed.Length, 0, 6, mixed), Send(mixed, False, 5))
+
+        Dim f = Open()
+        AddHandler f.TextChanged, Sub() titles.Add(f.Text)
+        f.Controls("tbText").Text = String.Concat(Enumerable.Repeat("абвгд", 60))
+        CType(f.Controls("btnLoadRunString"), Button).PerformClick()
+        Assert.Equal(Frame(255, 45, 1, String.Concat(Enumerable.Repeat("АБВГД", 60))), Received())
+        Assert.Equal({"Загрузка...100%", "Данные загружены!"}, titles.Skip(titles.Count - 3).Take(2))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowClosesThePort()
+        Dim f = Open()
+        Assert.True(HoldsPort())
+        f.Close()
+        Assert.False(HoldsPort())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If timer IsNot Nothing Then timer.Stop()
+        If form IsNot Nothing Then form.Close()
+        If sign IsNot Nothing AndAlso Not sign.HasExited Then sign.Kill()
+        File.Delete("COM1")
+    End Sub
+End Class
