@@ -7,6 +7,8 @@ Public Class FormTests
     Private form As Stroca.Form1
     Private dialog As Form
     Private timer As Timer
+    Private ReadOnly titles As New List(Of String)
+    Private Const Lines = "Бегущая строка" & vbCrLf & "Вторая Line"
 
     ' Starts the stand-in sign on ./COM1 and opens the form on it.
     Private Function Open() As Stroca.Form1
@@ -14,6 +16,7 @@ Public Class FormTests
         sign = Process.Start(New ProcessStartInfo("../../../../stubs/sign.sh") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Do Until File.Exists("COM1") : Threading.Thread.Sleep(50) : Loop
         form = New Stroca.Form1
+        AddHandler form.TextChanged, Sub() titles.Add(form.Text)
         form.Show()
         Return form
     End Function
@@ -41,8 +44,8 @@ Public Class FormTests
                 timer.Stop()
                 dialog = d
                 Dim all = AllControls(d).ToList()
-                For Each name In all.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                    name.Text = path
+                For Each box In all.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                    box.Text = path
                 Next
                 all.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
             End Sub
@@ -92,42 +95,35 @@ Public Class FormTests
     <Fact>
     Public Sub OpenReadsAWindows1251File()
         Dim path = IO.Path.GetFullPath("open.txt")
-        Dim text = "Бегущая строка" & vbCrLf & "Вторая Line"
-        File.WriteAllBytes(path, Encoding.GetEncoding(1251).GetBytes(text))
+        File.WriteAllBytes(path, Encoding.GetEncoding(1251).GetBytes(Lines))
         Dim f = Open()
         Answer(path, "Open")
         CType(f.Controls("Button1"), Button).PerformClick()
-        Assert.Equal(text, f.Controls("tbText").Text)
+        Assert.Equal(Lines, f.Controls("tbText").Text)
     End Sub
 
     <Fact>
     Public Sub SaveWritesTheBoxAsWindows1251()
         Dim path = IO.Path.GetFullPath("save.txt")
         File.Delete(path)
-        Dim text = "Бегущая строка" & vbCrLf & "Вторая Line"
         Dim f = Open()
-        f.Controls("tbText").Text = text
+        f.Controls("tbText").Text = Lines
         Answer(path, "Save")
         CType(f.Controls("Button2"), Button).PerformClick()
-        Assert.Equal(Encoding.GetEncoding(1251).GetBytes(text & Environment.NewLine), File.ReadAllBytes(path))
+        Assert.Equal(Encoding.GetEncoding(1251).GetBytes(Lines & Environment.NewLine), File.ReadAllBytes(path))
     End Sub
 
     <Fact>
     Public Sub RunStringSendsTheFrame()
         Dim demo = "      ЭТО ДЕМО РЕЖИМ. ЗАГРУЗИТЕ СВОЙ ТЕКСТ!      "
-        Dim titles As New List(Of String)
-        Dim sent = Send("", True, 0)
-        Assert.Equal(Frame(demo.Length, 0, 1, demo), sent)
+        Assert.Equal(Frame(demo.Length, 0, 1, demo), Send("", True, 0))
         Assert.Equal(demo, form.Controls("tbText").Text)
 
         Dim mixed = "Бегущая строка, Line"
         Assert.Equal(Frame(mixed.Length, 0, 6, mixed), Send(mixed, False, 5))
 
-        Dim f = Open()
-        AddHandler f.TextChanged, Sub() titles.Add(f.Text)
-        f.Controls("tbText").Text = String.Concat(Enumerable.Repeat("абвгд", 60))
-        CType(f.Controls("btnLoadRunString"), Button).PerformClick()
-        Assert.Equal(Frame(255, 45, 1, String.Concat(Enumerable.Repeat("АБВГД", 60))), Received())
+        Dim capitals = Frame(255, 45, 1, String.Concat(Enumerable.Repeat("АБВГД", 60)))
+        Assert.Equal(capitals, Send(String.Concat(Enumerable.Repeat("абвгд", 60)), True, 0))
         Assert.Equal({"Загрузка...100%", "Данные загружены!"}, titles.Skip(titles.Count - 3).Take(2))
     End Sub
 
