@@ -114,6 +114,8 @@ Partial Public Class Form1
             ' "S" marks the start of a frame and goes before the length bytes.
             serialPort.Write("S")               'стартуем 
 
+            ' The frame holds 509 characters after the length and the speed; the rest is not sent.
+            If r > 509 Then r = 509
             If r <= 255 Then
                 ' The length is split as a sum, not base 256. For example, 300 characters gives e1
                 ' = 255 and e2 = 45.
@@ -172,16 +174,16 @@ Partial Public Class Form1
             Threading.Thread.Sleep(1000)
             Me.Text = "БEГУЩAЯ CTPOКA"
 
-            btnLoadRunString.Enabled = True
-            Button1.Enabled = True
-            Button2.Enabled = True
-            cmbSpeed.Enabled = True
-
 
         Catch ex As Exception
 
             MsgBox(ex.ToString)
 
+        Finally
+            btnLoadRunString.Enabled = True
+            Button1.Enabled = True
+            Button2.Enabled = True
+            cmbSpeed.Enabled = True
         End Try
 
     End Sub

@@ -68,12 +68,14 @@ Public Class FormTests
         Return "S" & String.Concat(values.Select(Function(v) v.ToString("X2"))).PadRight(1024, "0"c)
     End Function
 
-    ' Sends the text with Run string from a new form and gives what the sign got.
+    ' Sends the text with Run string from a new form and gives what the sign got; an error's message
+    ' box is answered.
     Private Function Send(text As String, upper As Boolean, speedIndex As Integer) As String
         Dim f = Open()
         f.Controls("tbText").Text = text
         CType(f.Controls("cbUpper"), CheckBox).Checked = upper
         CType(f.Controls("cmbSpeed"), ComboBox).SelectedIndex = speedIndex
+        Answer("", "OK")
         CType(f.Controls("btnLoadRunString"), Button).PerformClick()
         Return Received()
     End Function
@@ -125,6 +127,19 @@ Public Class FormTests
         Dim capitals = Frame(255, 45, 1, String.Concat(Enumerable.Repeat("АБВГД", 60)))
         Assert.Equal(capitals, Send(String.Concat(Enumerable.Repeat("абвгд", 60)), True, 0))
         Assert.Equal({"Загрузка...100%", "Данные загружены!"}, titles.Skip(titles.Count - 3).Take(2))
+
+        ' Past the 509 characters that a frame holds, the first 509 are sent.
+        Dim tooLong = String.Concat(Enumerable.Repeat("абвгд", 120))
+        Assert.Equal(Frame(255, 254, 1, tooLong.Substring(0, 509)), Send(tooLong, False, 0))
+
+        ' A send that fails, here on a port that could not be opened, gives the controls back.
+        Dispose()
+        Answer("", "OK")
+        form = New Stroca.Form1
+        form.Show()
+        Answer("", "OK")
+        CType(form.Controls("btnLoadRunString"), Button).PerformClick()
+        Assert.All({"btnLoadRunString", "Button1", "Button2", "cmbSpeed"}, Sub(name) Assert.True(form.Controls(name).Enabled))
     End Sub
 
     <Fact>
