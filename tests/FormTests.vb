@@ -21,6 +21,14 @@ Public Class FormTests
         Return form
     End Function
 
+    ' Opens the form with no ./COM1; the message box that tells why is answered.
+    Private Sub OpenWithoutPort()
+        Dispose()
+        Answer("", "OK")
+        form = New Stroca.Form1
+        form.Show()
+    End Sub
+
     ' All that the sign has got: it is stopped to read it.
     Private Function Received() As String
         Threading.Thread.Sleep(300)
@@ -86,10 +94,7 @@ Public Class FormTests
         Assert.True(f.Visible)
         Assert.True(HoldsPort())
 
-        Dispose()
-        Answer("", "OK")
-        form = New Stroca.Form1
-        form.Show()
+        OpenWithoutPort()
         Assert.Equal("MessageBoxForm", dialog.GetType().Name)
         Assert.True(form.Visible)
     End Sub
@@ -133,10 +138,7 @@ Public Class FormTests
         Assert.Equal(Frame(255, 254, 1, tooLong.Substring(0, 509)), Send(tooLong, False, 0))
 
         ' A send that fails, here on a port that could not be opened, gives the controls back.
-        Dispose()
-        Answer("", "OK")
-        form = New Stroca.Form1
-        form.Show()
+        OpenWithoutPort()
         Answer("", "OK")
         CType(form.Controls("btnLoadRunString"), Button).PerformClick()
         Assert.All({"btnLoadRunString", "Button1", "Button2", "cmbSpeed"}, Sub(name) Assert.True(form.Controls(name).Enabled))
