@@ -91,7 +91,7 @@ Partial Public Class Form1
 
 
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadRunString.Click
+    Private Sub btnLoadRunString_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadRunString.Click
         Try
             btnLoadRunString.Enabled = False
             Button1.Enabled = False
